@@ -1,0 +1,9 @@
+''' <summary>
+''' Unknown is 0, so it is the value of any field not yet set.
+''' </summary>
+Public Enum FeedFormat
+    Unknown
+    Atom
+    RSS
+    RDF
+End Enum
