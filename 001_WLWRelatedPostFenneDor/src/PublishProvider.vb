@@ -37,7 +37,7 @@ Public MustInherit Class PublishProvider
 
     ''' <summary>
     ''' Unknown throws with its name as the message, and any unlisted value throws a bare
-    ''' Exception. MovableType is served by the MetaWeblog provider.
+    ''' Exception. CommunityServerViaMetaWebLogAPI is served by the MetaWeblog provider too.
     ''' </summary>
     Friend Overloads Shared Function Create(ByVal format As PublishFormat) As PublishProvider
         Dim provider As PublishProvider = Nothing
@@ -45,10 +45,10 @@ Public MustInherit Class PublishProvider
         Select Case format
             Case PublishFormat.Unknown
                 Throw New Exception("PublishFormat.Unknown")
-            Case PublishFormat.MetaWebLog
+            Case PublishFormat.MetaWebLogAPI
                 provider = New MetaWebLogPublishProvider()
                 Exit Select
-            Case PublishFormat.MovableType
+            Case PublishFormat.CommunityServerViaMetaWebLogAPI
                 provider = New MetaWebLogPublishProvider()
                 Exit Select
             Case Else
@@ -95,13 +95,13 @@ Public MustInherit Class PublishProvider
     End Function
 
     ''' <summary>
-    ''' Decodes everything except the first byte. For example, a stream of length 10 gives an
-    ''' upper bound of 8, so 9 bytes are read from offset 1, covering bytes 1 to 9. The stream
-    ''' needs at least one byte, or the array size goes negative.
+    ''' Decodes everything after the three-byte UTF-8 mark that XmlTextWriter writes first. For
+    ''' example, a stream of length 10 gives an upper bound of 6, so 7 bytes are read from offset
+    ''' 3, covering bytes 3 to 9. The stream needs the mark, or the array size goes negative.
     ''' </summary>
     Protected Function GetStringFromMemStream(ByVal memStream As MemoryStream) As String
-        Dim memBytes(memStream.Length - 2) As Byte
-        memStream.Seek(1, SeekOrigin.Begin)
+        Dim memBytes(memStream.Length - 4) As Byte
+        memStream.Seek(3, SeekOrigin.Begin)
         memStream.Read(memBytes, 0, memBytes.GetLength(0))
         Return System.Text.Encoding.UTF8.GetString(memBytes)
     End Function

@@ -290,6 +290,7 @@ Namespace Rdf
             Else
                 Throw New Exception("Unrecognized feed format")
             End If
+            URL = url
         End Sub
 
         Public Overrides Sub Load(ByVal xml As XmlReader)
@@ -324,9 +325,9 @@ Namespace Rdf
                         ' branches need no extra Read.
                         Title = xml.ReadElementContentAsString
                     ElseIf sElementName = LinkElement Then
-                        ' The link is stored in URL, which Refresh reloads from. ContentURL is
-                        ' left unchanged.
-                        URL = xml.ReadElementContentAsString
+                        ' The link is the site, kept in ContentURL. URL, which Refresh reloads
+                        ' from, is the address the feed was read from.
+                        ContentURL = xml.ReadElementContentAsString
                     ElseIf sElementName = DescriptionElement Then
                         Description = xml.ReadElementContentAsString
                     ElseIf sElementName = "image" Then
@@ -349,9 +350,8 @@ Namespace Rdf
                     ElseIf sElementName = DcTitleElement Then
                         dcTitle = xml.ReadElementContentAsString
                     ElseIf sElementName = DcCreatorElement Then
-                        ' Only an empty dc:creator is read here, and it yields an empty string. A
-                        ' non-empty one is stepped into, and its children go through the loop.
-                        If xml.IsEmptyElement Then
+                        ' A dc:creator with content is read here. An empty one is stepped past.
+                        If Not xml.IsEmptyElement Then
                             dcCreator = xml.ReadElementContentAsString
                         Else
                             xml.Read()

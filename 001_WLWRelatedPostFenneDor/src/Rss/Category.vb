@@ -27,14 +27,13 @@ Namespace Rss
     End Property
 
     ''' <summary>
-    ''' Reads the text of one category. Domain is captured only when the reader already sits on the
-    ''' domain attribute. Reading stops at the first end tag, which is the category's own because it
+    ''' Reads the text of one category, and its domain from the category element. Reading stops at the first end tag, which is the category's own because it
     ''' holds only text.
     ''' </summary>
     Friend Sub Load(ByVal xml As XmlReader)
       Do While True
-        If xml.NodeType = XmlNodeType.Attribute And xml.Name = domainAttribute Then
-          Domain = xml.Value
+        If xml.NodeType = XmlNodeType.Element And xml.Name = categoryElement Then
+          Domain = xml.GetAttribute(domainAttribute)
           xml.Read()
         ElseIf xml.NodeType = XmlNodeType.Text Then
           Value = xml.Value

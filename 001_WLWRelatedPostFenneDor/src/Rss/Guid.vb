@@ -31,13 +31,13 @@ Namespace Rss
     End Property
 
     ''' <summary>
-    ''' Reads the guid text until its end tag. Convert.ToBoolean accepts "true" or "false" in any
+    ''' Reads isPermaLink from the guid element, then its text until its end tag. Convert.ToBoolean accepts "true" or "false" in any
     ''' case and throws on anything else.
     ''' </summary>
     Friend Sub Load(ByVal xml As XmlReader)
       Do While True
-        If xml.NodeType = XmlNodeType.Attribute And xml.Name = isPermaLinkAttribute Then
-          IsPermaLink = Convert.ToBoolean(xml.Value)
+        If xml.NodeType = XmlNodeType.Element And xml.Name = guidElement Then
+          If xml.GetAttribute(isPermaLinkAttribute) IsNot Nothing Then IsPermaLink = Convert.ToBoolean(xml.GetAttribute(isPermaLinkAttribute))
           xml.Read()
         ElseIf xml.NodeType = XmlNodeType.Text Then
           Value = xml.Value

@@ -284,8 +284,8 @@ Namespace Rss
             End Try
 
             LoadComments()
-            ' This replaces any URL taken from the link element while parsing, so URL ends up as
-            ' the address that was fetched. It is not set when loading fails.
+            ' URL is the address that was fetched; the channel's link is in ContentURL. It is not
+            ' set when loading fails.
             Me.URL = url
         End Sub
 
@@ -326,7 +326,7 @@ Namespace Rss
                             Description = xml.ReadElementContentAsString()
 
                         Case linkElement
-                            URL = xml.ReadElementContentAsString()
+                            ContentURL = xml.ReadElementContentAsString()
 
                         Case languageElement
                             Language = xml.ReadElementContentAsString()

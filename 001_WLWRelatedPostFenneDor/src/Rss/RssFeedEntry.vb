@@ -253,7 +253,7 @@ Namespace Rss
       If Title <> String.Empty Then xml.WriteElementString(TitleElement, Title)
       If Url <> String.Empty Then xml.WriteElementString(LinkElement, Url)
       If Description <> String.Empty Then xml.WriteElementString(DescriptionElement, Description)
-      If AuthorName <> String.Empty Then xml.WriteElementString(DcCreatorElement, AuthorName)
+      If AuthorName <> String.Empty Then xml.WriteElementString("dc", "creator", "http://purl.org/dc/elements/1.1/", AuthorName)
 
       For Each item As Category In Categories
         item.Save(xml)

@@ -29,13 +29,12 @@ Namespace Rss
     End Property
 
     ''' <summary>
-    ''' Reads the source text until its end tag. Url is captured only when the reader already sits
-    ''' on the url attribute.
+    ''' Reads the url attribute of the source element, then its text until its end tag.
     ''' </summary>
     Friend Sub Load(ByVal xml As XmlReader)
       Do
-        If xml.NodeType = XmlNodeType.Attribute And xml.Name = urlElement Then
-          Url = xml.Value
+        If xml.NodeType = XmlNodeType.Element And xml.Name = sourceElement Then
+          Url = xml.GetAttribute(urlElement)
           xml.Read()
         ElseIf xml.NodeType = XmlNodeType.Text Then
           Value = xml.Value

@@ -87,14 +87,14 @@ Namespace Rss
     End Sub
 
     ''' <summary>
-    ''' Writes one textInput element with the four values as its attributes.
+    ''' Writes one textInput element with the four values as its child elements.
     ''' </summary>
     Friend Sub Save(ByVal xml As Xml.XmlWriter)
         xml.WriteStartElement(textInputElement)
-        xml.WriteAttributeString(titleElement, Title)
-        xml.WriteAttributeString(descriptionElement, Description)
-        xml.WriteAttributeString(nameElement, Name)
-        xml.WriteAttributeString(linkElement, Link)
+        xml.WriteElementString(titleElement, Title)
+        xml.WriteElementString(descriptionElement, Description)
+        xml.WriteElementString(nameElement, Name)
+        xml.WriteElementString(linkElement, Link)
         xml.WriteEndElement()
     End Sub
 
