@@ -20,27 +20,26 @@ Public Class FeedEntryList
             Return filterValue
         End Get
         Set(ByVal value As String)
-            If allEntries IsNot Nothing Then
-                Items.Clear()
-                For Each entry As FeedEntry In allEntries
-                    Items.Add(entry)
-                Next
-                allEntries = Nothing
-            End If
             filterValue = value
-            If Not String.IsNullOrEmpty(value) Then
+            If allEntries Is Nothing Then allEntries = New List(Of FeedEntry)(Items)
+            Dim shown As List(Of FeedEntry) = allEntries
+            If String.IsNullOrEmpty(value) Then
+                allEntries = Nothing
+            Else
                 Dim likeAt As Integer = value.IndexOf(" like ", StringComparison.OrdinalIgnoreCase)
-                Dim propertyName As String = value.Substring(0, likeAt).Trim()
+                Dim descriptor As PropertyDescriptor = TypeDescriptor.GetProperties(GetType(FeedEntry)).Find(value.Substring(0, likeAt).Trim(), True)
                 Dim text As String = value.Substring(likeAt + 6).Trim().Trim("'"c)
-                Dim descriptor As PropertyDescriptor = TypeDescriptor.GetProperties(GetType(FeedEntry)).Find(propertyName, True)
-                allEntries = New List(Of FeedEntry)(Items)
-                Items.Clear()
-                For Each entry As FeedEntry In allEntries
-                    Dim entryText As String = Convert.ToString(descriptor.GetValue(entry))
-                    If entryText.IndexOf(text, StringComparison.CurrentCultureIgnoreCase) >= 0 Then Items.Add(entry)
-                Next
+                shown = allEntries.FindAll(Function(entry As FeedEntry) _
+                    Convert.ToString(descriptor.GetValue(entry)).IndexOf(text, StringComparison.CurrentCultureIgnoreCase) >= 0)
             End If
-            ResetBindings()
+            ' Entries leave and come back one by one, in their order, as ItemDeleted and ItemAdded
+            ' changes: Mono's bound grid fails on a Reset that leaves fewer rows than its position.
+            For index As Integer = Count - 1 To 0 Step -1
+                If Not shown.Contains(Items(index)) Then RemoveAt(index)
+            Next
+            For index As Integer = 0 To shown.Count - 1
+                If index >= Count OrElse Items(index) IsNot shown(index) Then Insert(index, shown(index))
+            Next
         End Set
     End Property
 

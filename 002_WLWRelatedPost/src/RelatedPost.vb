@@ -78,6 +78,7 @@ Public Class RelatedPost
 
     Private Sub FeedsComboBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FeedsComboBox.TextChanged
         If FeedsComboBox.Text = "" Then
+            PostDataGridView.DataSource = Nothing
             FeedBindingSource.DataSource = Nothing
         End If
 
@@ -213,9 +214,9 @@ Public Class RelatedPost
                     Select Case _Settings.MultiFeedDelimiter
                         Case Settings.FeedDelimiterOptions.NewLine
                             HTML.Append("<br>")
-                        Case Settings.FeedDelimiterOptions.Space
+                        Case Settings.FeedDelimiterOptions.SimpleSpace
                             HTML.Append(" ")
-                        Case Settings.FeedDelimiterOptions.SpaceSpace
+                        Case Settings.FeedDelimiterOptions.NonBreakingSpace
                             HTML.Append("&nbsp;")
                         Case Else
                             HTML.Append("<br>")
@@ -276,7 +277,11 @@ Public Class RelatedPost
                 FeedDoc = My.FenneDor.Blogs.Read(URL)
             End If
 
+            ' The grid is bound anew to each list, and let go before the list goes: Mono's grid
+            ' binds its columns only when it is bound, and fails when a bound list is replaced.
+            PostDataGridView.DataSource = Nothing
             FeedBindingSource.DataSource = FeedDoc.Entries
+            PostDataGridView.DataSource = FeedBindingSource
 
         Catch Ex As Exception
             MsgBox("Error loading posts " & vbCrLf & vbCrLf & Ex.Message)
@@ -333,6 +338,7 @@ Public Class RelatedPost
 
     Private Sub ManageSourceList()
         Dim CurrentFeedOPML As String = _Settings.FeedOPML
+        PostDataGridView.DataSource = Nothing
         FeedBindingSource.DataSource = Nothing
         _Settings.LastUsedFeed = ""
         FeedsComboBox.SelectedIndex = -1

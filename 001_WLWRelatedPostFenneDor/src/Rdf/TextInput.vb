@@ -52,14 +52,18 @@ Namespace Rdf
     ''' <summary>
     ''' Reads one textInput block. Both "textInput" and "textinput" open and close it.
     ''' ReadElementContentAsString already moves past each child's end tag, so only the other
-    ''' branches call Read. Reading stops at the closing tag or at end of input.
+    ''' branches call Read. Reading stops at the closing tag, past an empty element, or at end of
+    ''' input.
     ''' </summary>
     Friend Sub Load(ByVal xml As XmlReader)
       Do While True
         If xml.NodeType = XmlNodeType.Element Then
           Select Case xml.Name
             Case textInputElement, "textinput"
+              ' An empty element has no end tag: stop past it, as Image does.
+              Dim isEmpty As Boolean = xml.IsEmptyElement
               xml.Read()
+              If isEmpty Then Exit Do
 
             Case titleElement
               Title = xml.ReadElementContentAsString()
