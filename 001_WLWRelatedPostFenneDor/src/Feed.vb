@@ -175,8 +175,9 @@ Public MustInherit Class Feed
     End Function
 
     ''' <summary>
-    ''' Reads an RFC 822 date of RSS (day name optional; GMT, UT, Z, a US zone or +hhmm) or a W3C
-    ''' date of dc:date, and gives it in UTC. Text that is neither throws FormatException.
+    ''' Reads an RFC 822 date of RSS (day name optional; GMT, UT, Z, a US zone or +hhmm), a W3C
+    ''' date of dc:date, or else a date in the current culture's form, as RdfFeed writes
+    ''' sy:updateBase; gives it in UTC. Text that is no date throws FormatException.
     ''' </summary>
     Public Shared Function ParseDate(ByVal text As String) As Date
         Dim value As String = text.Trim()
@@ -188,7 +189,7 @@ Public MustInherit Class Feed
 
         If value.Contains(",") Then value = value.Substring(value.IndexOf(","c) + 1).Trim()
         Dim zoneAt As Integer = value.LastIndexOf(" "c)
-        If zoneAt < 0 Then Throw New FormatException("Not a date: " & text)
+        If zoneAt < 0 Then Return Date.SpecifyKind(Date.Parse(text, CultureInfo.CurrentCulture), DateTimeKind.Utc)
         Dim zone As String = value.Substring(zoneAt + 1).ToUpperInvariant()
         Dim offsetHours As Integer
         Select Case zone
@@ -199,7 +200,7 @@ Public MustInherit Class Feed
             Case "MST", "PDT" : offsetHours = -7
             Case "PST" : offsetHours = -8
             Case Else
-                If zone.Length <> 5 OrElse (zone(0) <> "+"c And zone(0) <> "-"c) Then Throw New FormatException("Not a date: " & text)
+                If zone.Length <> 5 OrElse (zone(0) <> "+"c And zone(0) <> "-"c) Then Return Date.SpecifyKind(Date.Parse(text, CultureInfo.CurrentCulture), DateTimeKind.Utc)
         End Select
         Dim local As Date = Date.ParseExact(value.Substring(0, zoneAt).Trim(), _
             New String() {"d MMM yyyy HH:mm:ss", "d MMM yyyy HH:mm", "d MMM yy HH:mm:ss", "d MMM yy HH:mm"}, _

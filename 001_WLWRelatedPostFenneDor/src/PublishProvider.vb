@@ -137,7 +137,7 @@ Public MustInherit Class PublishProvider
                 End If
                 If segCount > 1 Then
                     blogID = blogURI.Segments(segCount - 1)
-                    apiURL = apiURL.Replace(blogID, "")
+                    apiURL = apiURL.Substring(0, apiURL.Length - blogID.Length)
                     blogID = blogID.Trim("/"c)
                     ' An empty setting falls back to metablog.aspx beside the blog directory.
                     If My.Settings.MetablogAPIEndpoint = "" Then

@@ -290,7 +290,9 @@ Namespace Rdf
             Else
                 Throw New Exception("Unrecognized feed format")
             End If
-            URL = url
+            xmlRead.Close()
+            oStream.Close()
+            Me.URL = url
         End Sub
 
         Public Overrides Sub Load(ByVal xml As XmlReader)

@@ -390,7 +390,7 @@ Namespace Rss
                             ' Carica il singolo elemento
                             entry = CType(CreateEntry(), RssFeedEntry)
                             entry.Load(xml)
-                            If entry.PubDate >= SubscriptionDate Then
+                            If entry.PublicationDate >= SubscriptionDate Then
                                 ' L'elemento è più recente della data di sottoscrizione
                                 ' al feed, quindi lo dobbiamo aggiungere
                                 AddEntry(entry, True)

@@ -260,6 +260,7 @@ Namespace Rss
       Next
 
       If CommentsUrl <> String.Empty Then xml.WriteElementString(CommentsElement, CommentsUrl)
+      If CommentRss <> String.Empty Then xml.WriteElementString("wfw", "commentRss", "http://wellformedweb.org/CommentAPI/", CommentRss)
 
       If Enclosure IsNot Nothing Then Enclosure.Save(xml)
       If Me.Guid IsNot Nothing Then Me.Guid.Save(xml)

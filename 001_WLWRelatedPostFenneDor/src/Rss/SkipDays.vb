@@ -12,6 +12,7 @@ Namespace Rss
     Protected Const dayElement As String = "day"
 
     Friend Sub Load(ByVal xml As XmlReader)
+      xml.Read()
       Do While True
         If xml.NodeType = XmlNodeType.Element Then
           Select Case xml.Name
