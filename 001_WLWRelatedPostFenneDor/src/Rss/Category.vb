@@ -27,8 +27,8 @@ Namespace Rss
     End Property
 
     ''' <summary>
-    ''' Reads the text of one category, and its domain from the category element. Reading stops at the first end tag, which is the category's own because it
-    ''' holds only text.
+    ''' Reads the text of one category, and its domain from the category element. Reading stops at
+    ''' the first end tag, which is the category's own because it holds only text.
     ''' </summary>
     Friend Sub Load(ByVal xml As XmlReader)
       Do While True

@@ -31,8 +31,8 @@ Namespace Rss
     End Property
 
     ''' <summary>
-    ''' Reads isPermaLink from the guid element, then its text until its end tag. Convert.ToBoolean accepts "true" or "false" in any
-    ''' case and throws on anything else.
+    ''' Reads isPermaLink from the guid element, then its text until its end tag. Convert.ToBoolean
+    ''' accepts "true" or "false" in any case and throws on anything else.
     ''' </summary>
     Friend Sub Load(ByVal xml As XmlReader)
       Do While True
