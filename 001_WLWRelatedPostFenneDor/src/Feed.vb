@@ -176,8 +176,8 @@ Public MustInherit Class Feed
 
     ''' <summary>
     ''' Reads an RFC 822 date of RSS (day name optional; GMT, UT, Z, a US zone or +hhmm), a W3C
-    ''' date of dc:date, or else a date in the current culture's form, as RdfFeed writes
-    ''' sy:updateBase; gives it in UTC. Text that is no date throws FormatException.
+    ''' date of dc:date and sy:updateBase, or else a date in the current culture's form; gives it
+    ''' in UTC. Text that is no date throws FormatException.
     ''' </summary>
     Public Shared Function ParseDate(ByVal text As String) As Date
         Dim value As String = text.Trim()

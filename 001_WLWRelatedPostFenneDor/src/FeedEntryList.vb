@@ -1,8 +1,10 @@
 Imports System.ComponentModel
+Imports System.Text.RegularExpressions
 
 ''' <summary>
 ''' The entries of a feed. A BindingSource filters it with "Property like 'text'", which keeps the
-''' entries whose property holds the text, case ignored.
+''' entries whose property holds the text, case ignored; a quote in the text is doubled, and terms
+''' joined by AND must all hold.
 ''' </summary>
 <Serializable()> _
 Public Class FeedEntryList
@@ -26,11 +28,12 @@ Public Class FeedEntryList
             If String.IsNullOrEmpty(value) Then
                 allEntries = Nothing
             Else
-                Dim likeAt As Integer = value.IndexOf(" like ", StringComparison.OrdinalIgnoreCase)
-                Dim descriptor As PropertyDescriptor = TypeDescriptor.GetProperties(GetType(FeedEntry)).Find(value.Substring(0, likeAt).Trim(), True)
-                Dim text As String = value.Substring(likeAt + 6).Trim().Trim("'"c)
-                shown = allEntries.FindAll(Function(entry As FeedEntry) _
-                    Convert.ToString(descriptor.GetValue(entry)).IndexOf(text, StringComparison.CurrentCultureIgnoreCase) >= 0)
+                For Each term As Match In Regex.Matches(value, "(\w+)\s+like\s+'((?:[^']|'')*)'", RegexOptions.IgnoreCase)
+                    Dim descriptor As PropertyDescriptor = TypeDescriptor.GetProperties(GetType(FeedEntry)).Find(term.Groups(1).Value, True)
+                    Dim text As String = term.Groups(2).Value.Replace("''", "'")
+                    shown = shown.FindAll(Function(entry As FeedEntry) _
+                        Convert.ToString(descriptor.GetValue(entry)).IndexOf(text, StringComparison.CurrentCultureIgnoreCase) >= 0)
+                Next
             End If
             ' Entries leave and come back one by one, in their order, as ItemDeleted and ItemAdded
             ' changes: Mono's bound grid fails on a Reset that leaves fewer rows than its position.

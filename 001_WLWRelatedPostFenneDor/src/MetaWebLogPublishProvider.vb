@@ -51,6 +51,7 @@ Public Class MetaWebLogPublishProvider
                 ' The whole body is read and parsed, so a reply that is not XML makes LoadXml
                 ' throw XmlException.
                 .LoadXml(New StreamReader(httpResponse.GetResponseStream).ReadToEnd)
+                httpResponse.Close()
 
                 'See if the response parsed as a post response.  If not, grab the fault struct.
                 Dim responseXmlNode As Xml.XmlNode = .SelectSingleNode("/methodResponse/params/param/value")

@@ -20,11 +20,15 @@ Public MustInherit Class PublishProvider
 
     ''' <summary>
     ''' Builds a provider for the format and passes the entry to its PublishEntry overload that
-    ''' takes an explicit blog id.
+    ''' takes an explicit blog id, or to that ModifyEntry overload when isNewEntry is False.
     ''' </summary>
     Public Shared Sub PublishEntry(ByVal format As PublishFormat, ByVal address As String, ByVal blogId As String, ByVal userName As String, ByVal userPassword As String, ByVal entryTitle As String, ByVal entryDescription As String, ByVal isNewEntry As Boolean)
         Dim provider As PublishProvider = PublishProvider.Create(format)
-        provider.PublishEntry(address, blogId, userName, userPassword, entryTitle, entryDescription)
+        If isNewEntry Then
+            provider.PublishEntry(address, blogId, userName, userPassword, entryTitle, entryDescription)
+        Else
+            provider.ModifyEntry(address, blogId, userName, userPassword, entryTitle, entryDescription)
+        End If
     End Sub
     ''' <summary>
     ''' Same as above, but the provider works out the endpoint and blog id from the blog
@@ -32,7 +36,11 @@ Public MustInherit Class PublishProvider
     ''' </summary>
     Public Shared Sub PublishEntry(ByVal format As PublishFormat, ByVal address As String, ByVal userName As String, ByVal userPassword As String, ByVal entryTitle As String, ByVal entryDescription As String, ByVal isNewEntry As Boolean)
         Dim provider As PublishProvider = PublishProvider.Create(format)
-        provider.PublishEntry(address, userName, userPassword, entryTitle, entryDescription)
+        If isNewEntry Then
+            provider.PublishEntry(address, userName, userPassword, entryTitle, entryDescription)
+        Else
+            provider.ModifyEntry(address, userName, userPassword, entryTitle, entryDescription)
+        End If
     End Sub
 
     ''' <summary>
@@ -75,7 +83,7 @@ Public MustInherit Class PublishProvider
             httpRequest.AutomaticDecompression = DecompressionMethods.Deflate
 
             Dim requestStream As Stream = httpRequest.GetRequestStream
-            requestStream.Write(New System.Text.ASCIIEncoding().GetBytes(content), 0, content.Length)
+            requestStream.Write(Encoding.UTF8.GetBytes(content), 0, Encoding.UTF8.GetByteCount(content))
             requestStream.Flush()
             requestStream.Close()
             Return httpRequest
@@ -87,7 +95,7 @@ Public MustInherit Class PublishProvider
             httpRequest.AutomaticDecompression = DecompressionMethods.Deflate
 
             Dim requestStream As Stream = httpRequest.GetRequestStream
-            requestStream.Write(New System.Text.ASCIIEncoding().GetBytes(content), 0, content.Length)
+            requestStream.Write(Encoding.UTF8.GetBytes(content), 0, Encoding.UTF8.GetByteCount(content))
             requestStream.Flush()
             requestStream.Close()
             Return httpRequest

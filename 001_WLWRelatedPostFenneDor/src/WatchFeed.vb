@@ -138,7 +138,7 @@ Partial Public Class WatchFeed
         Timer1_Elapsed(Nothing, Nothing)
     End Sub
     Public Sub Remove(ByVal feed As Feed)
-        feedList.Remove(LCase(feed.ContentURL))
+        feedList.Remove(LCase(feed.URL))
     End Sub
     Public Sub RemoveAll()
         feedList.Clear()

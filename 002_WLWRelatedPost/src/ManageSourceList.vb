@@ -92,13 +92,22 @@ Public Class ManageSourceList
         ' The source is detached before the target index is read, so a sibling moved from above
         ' shifts the target's index by one before the insert.
         sourceNode.Remove()
-        If targetNode Is Nothing Then
-            ' Nodes.Find and ContainsKey match the node Name. Only the two-argument Add in
-            ' LoadOPML sets that Name; Add with one argument sets only the Text.
+        If sourceNode.Tag Is Nothing Then
+            ' A group stays at the top level, where SaveOPML reads groups: before the group dropped
+            ' on or the group of the feed dropped on, or last.
+            If targetNode IsNot Nothing AndAlso targetNode.Parent IsNot Nothing Then targetNode = targetNode.Parent
+            If targetNode Is Nothing Then
+                targetTree.Nodes.Add(sourceNode)
+            Else
+                targetTree.Nodes.Insert(targetNode.Index, sourceNode)
+            End If
+        ElseIf targetNode Is Nothing Then
+            ' Nodes.Find and ContainsKey match the node Name, which only the two-argument Add
+            ' sets; Add with one argument sets only the Text.
             Dim rootSearchResult As TreeNode() = Me.ListTreeView.Nodes.Find(ROOTNODEKEY, False)
             Dim rootNode As TreeNode
             If rootSearchResult.Length = 0 Then
-                rootNode = Me.ListTreeView.Nodes.Add(ROOTNODEKEY)
+                rootNode = Me.ListTreeView.Nodes.Add(ROOTNODEKEY, ROOTNODEKEY)
             Else
                 rootNode = rootSearchResult(0)
             End If
@@ -133,18 +142,18 @@ Public Class ManageSourceList
         Dim targetNode As TreeNode = targetTree.GetNodeAt(targetPoint)
         If targetTree.SelectedNode IsNot targetNode Then
             targetTree.SelectedNode = targetNode
-            Dim nodeToSkip As TreeNode = CType(e.Data.GetData("System.Windows.Forms.TreeNode"), TreeNode)
-            ' Walks up from the hovered node so that a node cannot be dropped onto itself or any
-            ' of its descendants. Such a drop would detach the subtree from the tree.
-            While targetNode IsNot Nothing
-                If targetNode Is nodeToSkip Then
-                    e.Effect = DragDropEffects.None
-                    Exit Sub
-                End If
-                'ensure targetNode is not a child of nodeToSkip
-                targetNode = targetNode.Parent
-            End While
         End If
+        Dim nodeToSkip As TreeNode = CType(e.Data.GetData("System.Windows.Forms.TreeNode"), TreeNode)
+        ' Walks up from the hovered node on every event so that a node cannot be dropped onto
+        ' itself or any of its descendants. Such a drop would detach the subtree from the tree.
+        While targetNode IsNot Nothing
+            If targetNode Is nodeToSkip Then
+                e.Effect = DragDropEffects.None
+                Exit Sub
+            End If
+            'ensure targetNode is not a child of nodeToSkip
+            targetNode = targetNode.Parent
+        End While
         e.Effect = DragDropEffects.Move
     End Sub
 
@@ -158,6 +167,11 @@ Public Class ManageSourceList
             ToolStripSeparator2.Visible = False
             DeleteToolStripMenuItem.Visible = False
             RenameToolStripMenuItem.Visible = False
+        Else
+            ToolStripSeparator1.Visible = True
+            ToolStripSeparator2.Visible = True
+            DeleteToolStripMenuItem.Visible = True
+            RenameToolStripMenuItem.Visible = True
         End If
     End Sub
 
@@ -184,7 +198,10 @@ Public Class ManageSourceList
 
         Dim idialog As New InputDialog()
         If idialog.ShowDialog("", _
-        "") <> DialogResult.OK Then Return
+        "") <> DialogResult.OK Then
+            idialog.Dispose()
+            Return
+        End If
         Dim feedUrl As String = idialog.InputText
         idialog.Dispose()
         If feedUrl.Length = 0 Then Exit Sub
@@ -212,7 +229,7 @@ Public Class ManageSourceList
         If ListTreeView.SelectedNode Is Nothing Then
             Dim searchResult As TreeNode() = ListTreeView.Nodes.Find(ROOTNODEKEY, False)
             If searchResult.Length = 0 Then
-                newNode = ListTreeView.Nodes.Add(ROOTNODEKEY)
+                newNode = ListTreeView.Nodes.Add(ROOTNODEKEY, ROOTNODEKEY)
                 newNode = newNode.Nodes.Add(blog.Title)
             Else
                 newNode = searchResult(0).Nodes.Add(blog.Title)
@@ -235,7 +252,10 @@ Public Class ManageSourceList
     Private Sub AddGroup()
         Dim idialog As New InputDialog()
         If idialog.ShowDialog("New Feed/Post Source Group", _
-            "New Group name:") <> DialogResult.OK Then Return
+            "New Group name:") <> DialogResult.OK Then
+            idialog.Dispose()
+            Return
+        End If
 
         Dim groupName As String = idialog.InputText
         idialog.Dispose()

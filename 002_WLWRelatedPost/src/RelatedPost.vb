@@ -298,15 +298,16 @@ Public Class RelatedPost
         If Not _FilterApplied Then
             If TitleTextBox.Text.Length = 0 And BodyTextBox.Text.Length = 0 Then Exit Sub
             If TitleTextBox.Text.Length > 0 Then
-                TitleCriteria = String.Format("Title like '{0}'", TitleTextBox.Text)
+                TitleCriteria = String.Format("Title like '{0}'", TitleTextBox.Text.Replace("'", "''"))
                 Cursor = Cursors.WaitCursor
                 FeedBindingSource.Filter = TitleCriteria
                 Cursor = Cursors.Default
             End If
             If BodyTextBox.Text.Length > 0 Then
-                BodyCriteria = String.Format("Description like '{0}'", BodyTextBox.Text)
+                BodyCriteria = String.Format("Description like '{0}'", BodyTextBox.Text.Replace("'", "''"))
                 Cursor = Cursors.WaitCursor
-                FeedBindingSource.Filter = BodyCriteria
+                ' With both boxes filled, a post must match both.
+                FeedBindingSource.Filter = If(TitleCriteria = String.Empty, BodyCriteria, TitleCriteria & " AND " & BodyCriteria)
                 Cursor = Cursors.Default
             End If
 
@@ -331,6 +332,7 @@ Public Class RelatedPost
             Process.Start(URL)
             Me.Cursor = Cursors.Default
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
 
         End Try
 

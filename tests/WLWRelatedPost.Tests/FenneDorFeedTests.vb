@@ -34,13 +34,13 @@ Public Class FenneDorFeedTests
 <channel rdf:about=""http://example.org/"">
 <title>Fenne</title><link>http://example.org/</link><description>Notes</description>
 <dc:creator>Ann</dc:creator><dc:publisher>Pub</dc:publisher><dc:subject>vb</dc:subject><dc:language>it</dc:language><dc:rights>CC</dc:rights><dc:date>2024-01-02T10:00:00+01:00</dc:date>
-<sy:updateperiod>hourly</sy:updateperiod><sy:updatefrequency>2</sy:updatefrequency><sy:updatebase>2000-01-01T12:00+00:00</sy:updatebase>
+<sy:updatePeriod>hourly</sy:updatePeriod><sy:updateFrequency>2</sy:updateFrequency><sy:updateBase>2000-01-01T12:00+00:00</sy:updateBase>
 <image rdf:resource=""http://example.org/i.gif""/>
 <items><rdf:Seq><rdf:li rdf:resource=""http://example.org/1""/><rdf:li rdf:resource=""http://example.org/2""/></rdf:Seq></items>
 <textinput rdf:resource=""http://example.org/s""/>
 </channel>
 <image rdf:about=""http://example.org/i.gif""><title>Logo</title><url>http://example.org/i.gif</url><link>http://example.org/</link></image>
-<item rdf:about=""http://example.org/1""><title>First</title><link>http://example.org/1</link><description>One</description><dc:creator>Bob</dc:creator><dc:date>2024-01-02T09:00:00Z</dc:date></item>
+<item rdf:about=""http://example.org/1""><title>First</title><link>http://example.org/1</link><description>One</description><dc:creator>Bob</dc:creator><dc:subject>birds</dc:subject><dc:rights>CC</dc:rights><dc:date>2024-01-02T09:00:00Z</dc:date></item>
 <item rdf:about=""http://example.org/2""><title>Second</title><link>http://example.org/2</link></item>
 <textinput rdf:about=""http://example.org/s""><title>Search</title><description>Find</description><name>q</name><link>http://example.org/s</link></textinput>
 </rdf:RDF>"
@@ -74,7 +74,7 @@ Public Class FenneDorFeedTests
             .Image = New Rdf.Image With {.Title = "Logo", .Url = "http://example.org/i.gif", .Link = "http://example.org/"},
             .TextInput = New Rdf.TextInput With {.Title = "Search", .Description = "Find", .Name = "q", .Link = "http://example.org/s"}}
         feed.Entries.Add(New Rdf.RdfFeedEntry With {.Title = "First", .Url = "http://example.org/1", .Description = "One", .dcCreator = "Bob",
-            .dcDate = Utc(2024, 1, 2, 9, 0)})
+            .dcSubject = "birds", .dcRights = "CC", .dcDate = Utc(2024, 1, 2, 9, 0)})
         feed.Entries.Add(New Rdf.RdfFeedEntry With {.Title = "Second", .Url = "http://example.org/2"})
         Return feed
     End Function
@@ -97,8 +97,23 @@ Public Class FenneDorFeedTests
     Public Sub Save_WritesADocumentTheSameClassLoadsBackToTheSameValues(kind As String)
         Dim original As Feed = If(kind = "rss", DirectCast(ExpectedRss(), Feed), ExpectedRdf())
         Dim reloaded As Feed = NewFeed(kind)
-        Within(Sub() reloaded.Load(Reader(SaveToString(original))))
+        Dim saved As String = SaveToString(original, "th-TH")
+        Within(Sub() reloaded.Load(Reader(saved)))
         Assert.Equal(Dump(original), Dump(reloaded))
+        If kind = "rdf" Then Assert.Contains("xmlns=""http://purl.org/rss/1.0/""", saved)
+        If kind = "rdf" Then Assert.Contains("xmlns:sy=""http://purl.org/rss/1.0/modules/syndication/""", saved)
+    End Sub
+
+    <Fact>
+    Public Sub RssLoad_EmptyElementsAndOtherAttributes_KeepTheRestOfTheItem()
+        Dim feed As New Rss.RssFeed()
+        Within(Sub() feed.Load(Reader(Doc("rss", "F", Item("A", "<category/><description>About A</description>" &
+            "<enclosure url=""http://example.org/a.mp4"" title=""Ep"" length=""3000000000"" type=""video/mp4""/><guid isPermaLink=""false"">a-1</guid>" &
+            "<source url=""http://other.example.org/rss""/>"), Item("B")))))
+        Assert.Equal({"A", "B"}, Titles(feed.Entries))
+        Dim entry = DirectCast(feed.Entries(0), Rss.RssFeedEntry)
+        Assert.Equal({"About A", "3000000000", "video/mp4", "a-1", "http://other.example.org/rss"},
+                     {entry.Description, entry.Enclosure.Length.ToString(), entry.Enclosure.Type, entry.Guid.Value, entry.Source.Url})
     End Sub
 
     <Theory>
@@ -142,7 +157,7 @@ Public Class FenneDorFeedTests
         Dim feed = NewFeed(kind)
         feed.Load(url)
         File.WriteAllText(New Uri(url).LocalPath, Doc(kind, "New", Item("C")))
-        feed.Refresh()
+        Assert.True(feed.Refresh())
         Dim fresh = NewFeed(kind)
         fresh.Load(url)
         Assert.Equal({"C"}, Titles(feed.Entries))
@@ -233,11 +248,18 @@ Public Class FenneDorFeedTests
         Return New Date(year, month, day, hour, minute, 0, DateTimeKind.Utc)
     End Function
 
-    Private Shared Function SaveToString(feed As Feed) As String
+    ''' <summary>The feed as Save writes it while the thread runs in the given culture.</summary>
+    Private Shared Function SaveToString(feed As Feed, cultureName As String) As String
         Dim text As New StringBuilder()
-        Using writer = XmlWriter.Create(text)
-            feed.Save(writer)
-        End Using
+        Dim culture As CultureInfo = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New CultureInfo(cultureName)
+        Try
+            Using writer = XmlWriter.Create(text)
+                feed.Save(writer)
+            End Using
+        Finally
+            Thread.CurrentThread.CurrentCulture = culture
+        End Try
         Return text.ToString()
     End Function
 

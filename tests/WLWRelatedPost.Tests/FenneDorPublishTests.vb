@@ -21,13 +21,17 @@ Public Class FenneDorPublishTests
     <InlineData("publish", "/api/rpc.aspx", "metaWeblog.newPost")>
     <InlineData("modify", "/api/rpc.aspx", "metaWeblog.editPost")>
     <InlineData("modify via blog", "/blogs/metablog.aspx", "metaWeblog.editPost")>
+    <InlineData("not new", "/api/rpc.aspx", "metaWeblog.editPost")>
+    <InlineData("not new via blog", "/blogs/metablog.aspx", "metaWeblog.editPost")>
     Public Sub ExplicitEndpointAndModifyEntry_SendTheMatchingMetaWeblogCall(form As String, endpoint As String, method As String)
-        Const title As String = "Hello"
+        Const title As String = "Café crème"
         Using server As New FenneDorTestServer(Ok)
             Dim provider As New MetaWebLogPublishProvider()
             Select Case form
                 Case "publish" : PublishProvider.PublishEntry(PublishFormat.MetaWebLogAPI, server.Url & "api/rpc.aspx", "myblog", "ann", "s3cret", title, Body, True)
                 Case "modify" : provider.ModifyEntry(server.Url & "api/rpc.aspx", "myblog", "ann", "s3cret", title, Body)
+                Case "not new" : PublishProvider.PublishEntry(PublishFormat.MetaWebLogAPI, server.Url & "api/rpc.aspx", "myblog", "ann", "s3cret", title, Body, False)
+                Case "not new via blog" : PublishProvider.PublishEntry(PublishFormat.MetaWebLogAPI, server.Url & "blogs/myblog/default.aspx", "ann", "s3cret", title, Body, False)
                 Case Else : provider.ModifyEntry(server.Url & "blogs/myblog/default.aspx", "ann", "s3cret", title, Body)
             End Select
             AssertCall(Assert.Single(server.Requests), endpoint, method, "myblog", title)

@@ -105,12 +105,20 @@ Public Class RelatedPostTests
                    shown.Add(Titles(dialog))
                    dialog.BodyTextBox.Text = "about apple"
                    shown.Add(Titles(dialog))
+                   dialog.FilterButton.PerformClick()
+                   dialog.TitleTextBox.Text = "'"
+                   shown.Add(Titles(dialog))
+                   dialog.TitleTextBox.Text = "bread"
+                   dialog.BodyTextBox.Text = "about"
+                   shown.Add(Titles(dialog))
                    dialog.Cancel_Button.PerformClick()
                End Sub, Nothing)
         Assert.Equal({"Tomato Soup"}, shown(0))
         Assert.Empty(shown(1))
         Assert.Equal({"Bread & Butter", "Tomato Soup", "Apple Pie"}, shown(2))
         Assert.Equal({"Apple Pie"}, shown(3))
+        Assert.Empty(shown(4))
+        Assert.Equal({"Bread & Butter"}, shown(5))
     End Sub
 
     <Fact>
@@ -203,6 +211,63 @@ Public Class RelatedPostTests
         Assert.Equal({"Friends", "Subscriptions"}, groups.Select(Function(group) group.Name))
         Assert.Equal({"Garden Diary|http://example.test/garden/|" & FeedUrl("garden"), "Baking Daily|http://example.test/baking/|" & FeedUrl("baking")}, _
                      groups(1).Select(Function(blog) blog.Title & "|" & blog.Url & "|" & blog.FeedUrl))
+    End Sub
+
+    <Fact>
+    Public Sub AddsFeedsWithNothingSelectedToOneNewSubscriptionsGroup()
+        File.WriteAllText(opml, "<opml><body><outline text='Friends'>" & Outline("cooking", "Cooking Notes") & "</outline></body></opml>")
+        WriteFeed("baking", "Baking Daily", "Rye Loaf")
+        ManageList(Sub(list)
+                       RelatedPostFormDriver.Click(list.AddFeedLinkLabel)
+                       RelatedPostFormDriver.Click(list.AddFeedLinkLabel)
+                       list.OK_Button.PerformClick()
+                   End Sub, FeedUrl("garden"), FeedUrl("baking"))
+        Assert.Equal({"Friends: Cooking Notes", "Subscriptions: Garden Diary, Baking Daily"}, Blogs.ReadOpml(opml).Select( _
+                     Function(group) group.Name & ": " & String.Join(", ", group.Select(Function(blog) blog.Title))))
+    End Sub
+
+    ''' <summary>
+    ''' Plays one drag event of the author's on the tree: the node held over the target node.
+    ''' </summary>
+    Private Shared Function Drag(ByVal tree As TreeView, ByVal held As TreeNode, ByVal target As TreeNode, ByVal eventName As String) As DragEventArgs
+        Dim over As Drawing.Point = tree.PointToScreen(New Drawing.Point(target.Bounds.X + 2, target.Bounds.Y + 2))
+        Dim args As New DragEventArgs(New DataObject(held), 0, over.X, over.Y, DragDropEffects.Move, DragDropEffects.None)
+        GetType(Control).GetMethod("On" & eventName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tree, {args})
+        Return args
+    End Function
+
+    <Fact>
+    Public Sub DragRefusesANodeOnItselfAndKeepsAGroupAtTheTop()
+        Dim effects As New List(Of DragDropEffects)
+        ManageList(Sub(list)
+                       Dim tree As TreeView = list.ListTreeView
+                       tree.ExpandAll()
+                       Dim cooking As TreeNode = tree.Nodes(0).Nodes(0)
+                       effects.Add(Drag(tree, cooking, cooking, "DragOver").Effect)
+                       effects.Add(Drag(tree, cooking, cooking, "DragOver").Effect)
+                       Drag(tree, tree.Nodes(1), tree.Nodes(0), "DragOver")
+                       Drag(tree, tree.Nodes(1), tree.Nodes(0), "DragDrop")
+                       list.OK_Button.PerformClick()
+                   End Sub)
+        Assert.Equal(New DragDropEffects() {DragDropEffects.None, DragDropEffects.None}, effects.ToArray())
+        Assert.Equal({"Subscriptions: Garden Diary", "Friends: Cooking Notes"}, Blogs.ReadOpml(opml).Select( _
+                     Function(group) group.Name & ": " & String.Join(", ", group.Select(Function(blog) blog.Title))))
+    End Sub
+
+    <Fact>
+    Public Sub ContextMenuOffersRenameAndDeleteWhenANodeIsSelected()
+        Dim offered As New List(Of Boolean)
+        ManageList(Sub(list)
+                       Dim open As Reflection.MethodInfo = GetType(ToolStripDropDown).GetMethod("OnOpening", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                       list.ListTreeView.SelectedNode = Nothing
+                       open.Invoke(list.TreeContextMenuStrip, {New System.ComponentModel.CancelEventArgs()})
+                       offered.Add(list.DeleteToolStripMenuItem.Available Or list.RenameToolStripMenuItem.Available)
+                       list.ListTreeView.SelectedNode = list.ListTreeView.Nodes(0)
+                       open.Invoke(list.TreeContextMenuStrip, {New System.ComponentModel.CancelEventArgs()})
+                       offered.Add(list.DeleteToolStripMenuItem.Available And list.RenameToolStripMenuItem.Available)
+                       list.Cancel_Button.PerformClick()
+                   End Sub)
+        Assert.Equal({False, True}, offered)
     End Sub
 
     <Theory>

@@ -129,7 +129,7 @@ Namespace Rdf
 
     ''' <summary>
     ''' RSS 1.0 item whose values live in the inherited Properties store, keyed by the element-name
-    ''' constants. All values are strings except dc:Date, which holds a DateTime.
+    ''' constants. All values are strings except dc:date, which holds a DateTime.
     ''' </summary>
     <Serializable()> _
     Public Class RdfFeedEntry
@@ -152,28 +152,28 @@ Namespace Rdf
         Protected Const dcCreatorElement As String = "dc:creator"
 
         'Other Elements
-        Protected Const dcTitleElement As String = "dc:Title"
-        Protected Const dcSubjectElement As String = "dc:Subject"
-        Protected Const dcDescriptionElement As String = "dc:Description"
-        Protected Const dcPublisherElement As String = "dc:Publisher"
-        Protected Const dcContributorElement As String = "dc:Contributor"
-        Protected Const dcDateElement As String = "dc:Date"
-        Protected Const dcTypeElement As String = "dc:Type"
-        Protected Const dcFormatElement As String = "dc:Format"
-        Protected Const dcIdentifierElement As String = "dc:Identifier"
-        Protected Const dcSourceElement As String = "dc:Source"
-        Protected Const dcLanguageElement As String = "dc:Language"
+        Protected Const dcTitleElement As String = "dc:title"
+        Protected Const dcSubjectElement As String = "dc:subject"
+        Protected Const dcDescriptionElement As String = "dc:description"
+        Protected Const dcPublisherElement As String = "dc:publisher"
+        Protected Const dcContributorElement As String = "dc:contributor"
+        Protected Const dcDateElement As String = "dc:date"
+        Protected Const dcTypeElement As String = "dc:type"
+        Protected Const dcFormatElement As String = "dc:format"
+        Protected Const dcIdentifierElement As String = "dc:identifier"
+        Protected Const dcSourceElement As String = "dc:source"
+        Protected Const dcLanguageElement As String = "dc:language"
         ''' <summary>
         ''' dcReleationElement and dcRelationElement hold the same text. Only dcReleationElement is
         ''' used as a key.
         ''' </summary>
-        Protected Const dcReleationElement As String = "dc:Relation"
-        Protected Const dcCoverageElement As String = "dc:Coverage"
-        Protected Const dcRightsElement As String = "dc:Rights"
-        Protected Const dcRelationElement As String = "dc:Relation"
+        Protected Const dcReleationElement As String = "dc:relation"
+        Protected Const dcCoverageElement As String = "dc:coverage"
+        Protected Const dcRightsElement As String = "dc:rights"
+        Protected Const dcRelationElement As String = "dc:relation"
 
         ''' <summary>
-        ''' Every property reads its key with a direct cast, so each one is seeded here. dc:Date
+        ''' Every property reads its key with a direct cast, so each one is seeded here. dc:date
         ''' starts at DateTime.MinValue, which Save treats as having no date.
         ''' </summary>
         Public Sub New()
@@ -200,7 +200,7 @@ Namespace Rdf
         End Sub
 
         ''' <summary>
-        ''' Falls back to Url, the link element, while no dc:Identifier is set. Setting an empty Id
+        ''' Falls back to Url, the link element, while no dc:identifier is set. Setting an empty Id
         ''' therefore makes the getter return Url again.
         ''' </summary>
         Public Overrides Property Id() As String
@@ -217,7 +217,7 @@ Namespace Rdf
         End Property
 
         ''' <summary>
-        ''' Shares the dc:Date key with dcDate, so setting either one changes both.
+        ''' Shares the dc:date key with dcDate, so setting either one changes both.
         ''' </summary>
         Public Overrides Property PublicationDate() As Date
             Get
@@ -465,8 +465,8 @@ Namespace Rdf
         ''' </summary>
         Friend Sub Save(ByVal xml As XmlWriter)
             Dim dcNamespace As String = "http://purl.org/dc/elements/1.1/"
-            ' User overrides are turned off so the date pattern does not follow local settings.
-            ' The sortable pattern gives year-month-day, then T and hour:minute:second, with no
+            ' User overrides are turned off, and the same format both gives the pattern and formats
+            ' the date, so local settings and calendars play no part. The sortable pattern gives year-month-day, then T and hour:minute:second, with no
             ' time zone.
             Dim dcDateFormat As DateTimeFormatInfo = (New CultureInfo("en-US", False)).DateTimeFormat
 
@@ -488,7 +488,7 @@ Namespace Rdf
             If dcPublisher <> String.Empty Then xml.WriteElementString("publisher", dcNamespace, dcPublisher)
             If dcContributor <> String.Empty Then xml.WriteElementString("contributor", dcNamespace, dcContributor)
             ' DateTime.MinValue means no date, so nothing is written.
-            If dcDate <> DateTime.MinValue Then xml.WriteElementString("date", dcNamespace, dcDate.ToString(dcDateFormat.SortableDateTimePattern))
+            If dcDate <> DateTime.MinValue Then xml.WriteElementString("date", dcNamespace, dcDate.ToString(dcDateFormat.SortableDateTimePattern, dcDateFormat))
 
             If dcType <> String.Empty Then xml.WriteElementString("type", dcNamespace, dcType)
             If dcFormat <> String.Empty Then xml.WriteElementString("format", dcNamespace, dcFormat)

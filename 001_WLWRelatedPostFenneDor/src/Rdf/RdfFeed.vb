@@ -61,11 +61,11 @@ Namespace Rdf
         ''' </summary>
         Public Overrides Property AuthorName() As String
             Get
-                If dcCreator IsNot Nothing Then
+                If dcCreator <> String.Empty Then
                     Return dcCreator
-                ElseIf dcPublisher IsNot Nothing Then
+                ElseIf dcPublisher <> String.Empty Then
                     Return dcPublisher
-                ElseIf dcContributor IsNot Nothing Then
+                ElseIf dcContributor <> String.Empty Then
                     Return dcContributor
                 Else
                     Return String.Empty
@@ -285,13 +285,17 @@ Namespace Rdf
             wCli.UseDefaultCredentials = True
             oStream = wCli.OpenRead(url)
             xmlRead = XmlReader.Create(oStream)
-            If Feed.GetFeedFormat(xmlRead) = FeedFormat.RDF Then
-                Load(xmlRead)
-            Else
-                Throw New Exception("Unrecognized feed format")
-            End If
-            xmlRead.Close()
-            oStream.Close()
+            Try
+                If Feed.GetFeedFormat(xmlRead) = FeedFormat.RDF Then
+                    Load(xmlRead)
+                Else
+                    Throw New Exception("Unrecognized feed format")
+                End If
+            Finally
+                xmlRead.Close()
+                oStream.Close()
+                wCli.Dispose()
+            End Try
             Me.URL = url
         End Sub
 
@@ -384,13 +388,13 @@ Namespace Rdf
                         dcCoverage = xml.ReadElementContentAsString
                     ElseIf sElementName = DcRightsElement Then
                         dcRights = xml.ReadElementContentAsString
-                    ElseIf sElementName = "sy:updateperiod" Then
+                    ElseIf sElementName = "sy:updatePeriod" Then
                         syUpdatePeriod = xml.ReadElementContentAsString
-                    ElseIf sElementName = "sy:updatefrequency" Then
+                    ElseIf sElementName = "sy:updateFrequency" Then
                         ' Text outside -32768 to 32767 raises OverflowException, and non-numeric
                         ' text raises FormatException.
                         syUpdateFrequency = Convert.ToInt16(xml.ReadElementContentAsString)
-                    ElseIf sElementName = "sy:updatebase" Then
+                    ElseIf sElementName = "sy:updateBase" Then
                         syUpdateBase = Feed.ParseDate(xml.ReadElementContentAsString)
                     Else
                         ' Skip moves past the whole unknown element with its children, so its
@@ -433,7 +437,7 @@ Namespace Rdf
         Public Overrides Sub Save(ByVal xml As System.Xml.XmlWriter)
             Dim dcNamespace As String = "http://purl.org/dc/elements/1.1/"
             Dim rdfNamespace As String = "http://www.w3.org/1999/02/22-rdf-syntax-ns#"
-            Dim syNamespace As String = "http://purl.org/rss/1.0/module/syndication/"
+            Dim syNamespace As String = "http://purl.org/rss/1.0/modules/syndication/"
             ' Passing False ignores user overrides of en-US. The sortable pattern gives
             ' yyyy-MM-ddTHH:mm:ss with no time zone.
             Dim oCultureInfo As New Globalization.CultureInfo("en-US", False)
@@ -442,7 +446,7 @@ Namespace Rdf
             xml.WriteAttributeString("xmlns", "rdf", Nothing, rdfNamespace)
             xml.WriteAttributeString("xmlns", "dc", Nothing, dcNamespace)
             xml.WriteAttributeString("xmlns", "sy", Nothing, syNamespace)
-            xml.WriteAttributeString("xmlns", "http://purl.org/rss/1.0")
+            xml.WriteAttributeString("xmlns", "http://purl.org/rss/1.0/")
             xml.WriteStartElement(ChannelElement)
             ' rdf:about and link both come from ContentURL and are written only when it is set.
             If ContentURL <> String.Empty Then xml.WriteAttributeString("rdf", "about", Nothing, ContentURL)
@@ -457,7 +461,7 @@ Namespace Rdf
             If dcDescription <> String.Empty Then xml.WriteElementString(DescriptionElement, dcNamespace, dcDescription)
             If dcPublisher <> String.Empty Then xml.WriteElementString("publisher", dcNamespace, dcPublisher)
             If dcContributor <> String.Empty Then xml.WriteElementString("contributor", dcNamespace, dcContributor)
-            If dcDate <> Date.MinValue Then xml.WriteElementString("date", dcNamespace, dcDate.ToString(oDateTimeFormat.SortableDateTimePattern))
+            If dcDate <> Date.MinValue Then xml.WriteElementString("date", dcNamespace, dcDate.ToString(oDateTimeFormat.SortableDateTimePattern, oDateTimeFormat))
             If dcType <> String.Empty Then xml.WriteElementString("type", dcNamespace, dcType)
             If dcFormat <> String.Empty Then xml.WriteElementString("format", dcNamespace, dcFormat)
             If dcIdentifier <> String.Empty Then xml.WriteElementString("identifier", dcNamespace, dcIdentifier)
@@ -466,12 +470,11 @@ Namespace Rdf
             If dcRelation <> String.Empty Then xml.WriteElementString("relation", dcNamespace, dcRelation)
             If dcCoverage <> String.Empty Then xml.WriteElementString("coverage", dcNamespace, dcCoverage)
             If dcRights <> String.Empty Then xml.WriteElementString("rights", dcNamespace, dcRights)
-            If syUpdatePeriod <> String.Empty Then xml.WriteElementString("updateperiod", syNamespace, syUpdatePeriod)
+            If syUpdatePeriod <> String.Empty Then xml.WriteElementString("updatePeriod", syNamespace, syUpdatePeriod)
             ' Integer.MinValue means no update frequency was set.
-            If syUpdateFrequency <> Integer.MinValue Then xml.WriteElementString("updatefrequency", syNamespace, syUpdateFrequency.ToString)
-            ' Written with the current culture's default date format, not the sortable pattern
-            ' used for dc:date.
-            If syUpdateBase <> Date.MinValue Then xml.WriteElementString("updatebase", syNamespace, syUpdateBase.ToString)
+            If syUpdateFrequency <> Integer.MinValue Then xml.WriteElementString("updateFrequency", syNamespace, syUpdateFrequency.ToString)
+            ' Written with the sortable pattern, as dc:date is.
+            If syUpdateBase <> Date.MinValue Then xml.WriteElementString("updateBase", syNamespace, syUpdateBase.ToString(oDateTimeFormat.SortableDateTimePattern, oDateTimeFormat))
             ' The rdf:Seq lists one rdf:li per entry, taking rdf:resource from item.Url. It walks
             ' Entries in the same order as the item elements written later, so the list and the
             ' items line up.
@@ -531,6 +534,7 @@ Namespace Rdf
             syUpdateFrequency = Integer.MinValue
             syUpdateBase = Date.MinValue
             Load(URL)
+            Return True
         End Function
 #End Region
 

@@ -27,14 +27,18 @@ Namespace Rss
     End Property
 
     ''' <summary>
-    ''' Reads the text of one category, and its domain from the category element. Reading stops at
-    ''' the first end tag, which is the category's own because it holds only text.
+    ''' Reads the text of one category, and its domain from the category element. Reading stops past
+    ''' an empty category, or at the first end tag, which is the category's own because it holds
+    ''' only text.
     ''' </summary>
     Friend Sub Load(ByVal xml As XmlReader)
       Do While True
         If xml.NodeType = XmlNodeType.Element And xml.Name = categoryElement Then
           Domain = xml.GetAttribute(domainAttribute)
+          ' An empty element has no end tag: stop past it.
+          Dim isEmpty As Boolean = xml.IsEmptyElement
           xml.Read()
+          If isEmpty Then Exit Do
         ElseIf xml.NodeType = XmlNodeType.Text Then
           Value = xml.Value
           xml.Read()

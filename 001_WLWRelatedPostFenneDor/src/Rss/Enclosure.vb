@@ -10,7 +10,7 @@ Namespace Rss
     Protected Const typeAttribute As String = "type"
 
     Private urlValue As String
-    Private lengthValue As Integer
+    Private lengthValue As Long
     Private typeValue As String
 
     Public Property Url() As String
@@ -21,11 +21,11 @@ Namespace Rss
         urlValue = value
       End Set
     End Property
-    Public Property Length() As Integer
+    Public Property Length() As Long
       Get
         Return lengthValue
       End Get
-      Set(ByVal value As Integer)
+      Set(ByVal value As Long)
         lengthValue = value
       End Set
     End Property
@@ -50,13 +50,12 @@ Namespace Rss
             Case urlAttribute
               Url = xml.Value
             Case lengthAttribute
-              ' Length is an Integer, so a size above 2147483647 bytes throws OverflowException
-              ' instead of loading.
-              Length = Convert.ToInt32(xml.Value)
+              ' Length is a Long, so media files above 2 GB load too.
+              Length = Convert.ToInt64(xml.Value)
             Case typeAttribute
               Type = xml.Value
             Case Else
-              xml.Skip()
+              ' Other attributes are passed over by MoveToNextAttribute, as Cloud does.
           End Select
         End If
         If Not xml.MoveToNextAttribute() Then Exit Do

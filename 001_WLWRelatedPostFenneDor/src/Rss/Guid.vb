@@ -31,14 +31,18 @@ Namespace Rss
     End Property
 
     ''' <summary>
-    ''' Reads isPermaLink from the guid element, then its text until its end tag. Convert.ToBoolean
-    ''' accepts "true" or "false" in any case and throws on anything else.
+    ''' Reads isPermaLink from the guid element, then its text until its end tag, or stops past an
+    ''' empty guid element. Convert.ToBoolean accepts "true" or "false" in any case and throws on
+    ''' anything else.
     ''' </summary>
     Friend Sub Load(ByVal xml As XmlReader)
       Do While True
         If xml.NodeType = XmlNodeType.Element And xml.Name = guidElement Then
           If xml.GetAttribute(isPermaLinkAttribute) IsNot Nothing Then IsPermaLink = Convert.ToBoolean(xml.GetAttribute(isPermaLinkAttribute))
+          ' An empty element has no end tag: stop past it.
+          Dim isEmpty As Boolean = xml.IsEmptyElement
           xml.Read()
+          If isEmpty Then Exit Do
         ElseIf xml.NodeType = XmlNodeType.Text Then
           Value = xml.Value
           xml.Read()

@@ -468,10 +468,10 @@ Namespace Rss
             If ManagingEditor <> String.Empty Then xml.WriteElementString(managingEditorElement, ManagingEditor)
             If WebMaster <> String.Empty Then xml.WriteElementString(webMasterElement, WebMaster)
             If PublishDate <> Date.MinValue Then
-                xml.WriteElementString(pubDateElement, PublishDate.ToString(dateFormat.RFC1123Pattern))
+                xml.WriteElementString(pubDateElement, PublishDate.ToString(dateFormat.RFC1123Pattern, dateFormat))
             End If
             If LastBuildDate <> Date.MinValue Then
-                xml.WriteElementString(lastBuildDateElement, LastBuildDate.ToString(dateFormat.RFC1123Pattern))
+                xml.WriteElementString(lastBuildDateElement, LastBuildDate.ToString(dateFormat.RFC1123Pattern, dateFormat))
             End If
             ' Optional elements are written in the same order as the RSS 2.0 channel element list,
             ' and items follow after all channel fields.

@@ -29,13 +29,17 @@ Namespace Rss
     End Property
 
     ''' <summary>
-    ''' Reads the url attribute of the source element, then its text until its end tag.
+    ''' Reads the url attribute of the source element, then its text until its end tag, or stops
+    ''' past an empty source element.
     ''' </summary>
     Friend Sub Load(ByVal xml As XmlReader)
       Do
         If xml.NodeType = XmlNodeType.Element And xml.Name = sourceElement Then
           Url = xml.GetAttribute(urlElement)
+          ' An empty element has no end tag: stop past it.
+          Dim isEmpty As Boolean = xml.IsEmptyElement
           xml.Read()
+          If isEmpty Then Exit Do
         ElseIf xml.NodeType = XmlNodeType.Text Then
           Value = xml.Value
           xml.Read()
