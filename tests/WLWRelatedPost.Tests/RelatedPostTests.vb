@@ -222,9 +222,15 @@ Public Class RelatedPostTests
                        RelatedPostFormDriver.Click(list.AddFeedLinkLabel)
                        list.OK_Button.PerformClick()
                    End Sub, FeedUrl("garden"), FeedUrl("baking"))
-        Assert.Equal({"Friends: Cooking Notes", "Subscriptions: Garden Diary, Baking Daily"}, Blogs.ReadOpml(opml).Select( _
-                     Function(group) group.Name & ": " & String.Join(", ", group.Select(Function(blog) blog.Title))))
+        Assert.Equal({"Friends: Cooking Notes", "Subscriptions: Garden Diary, Baking Daily"}, SavedGroups())
     End Sub
+
+    ''' <summary>
+    ''' The groups of the OPML file, "group: feed, feed" each.
+    ''' </summary>
+    Private Function SavedGroups() As String()
+        Return Blogs.ReadOpml(opml).Select(Function(group) group.Name & ": " & String.Join(", ", group.Select(Function(blog) blog.Title))).ToArray()
+    End Function
 
     ''' <summary>
     ''' Plays one drag event of the author's on the tree: the node held over the target node.
@@ -250,8 +256,7 @@ Public Class RelatedPostTests
                        list.OK_Button.PerformClick()
                    End Sub)
         Assert.Equal(New DragDropEffects() {DragDropEffects.None, DragDropEffects.None}, effects.ToArray())
-        Assert.Equal({"Subscriptions: Garden Diary", "Friends: Cooking Notes"}, Blogs.ReadOpml(opml).Select( _
-                     Function(group) group.Name & ": " & String.Join(", ", group.Select(Function(blog) blog.Title))))
+        Assert.Equal({"Subscriptions: Garden Diary", "Friends: Cooking Notes"}, SavedGroups())
     End Sub
 
     <Fact>

@@ -265,7 +265,8 @@ Namespace Rss
       If Enclosure IsNot Nothing Then Enclosure.Save(xml)
       If Me.Guid IsNot Nothing Then Me.Guid.Save(xml)
       If PubDate <> DateTime.MinValue Then xml.WriteElementString(PubDateElement, PubDate.ToString(FormatInfo.RFC1123Pattern, FormatInfo))
-      If DirectCast(Properties(DcDateElement), DateTime) <> DateTime.MinValue Then xml.WriteElementString("dc", "date", "http://purl.org/dc/elements/1.1/", DirectCast(Properties(DcDateElement), DateTime).ToString(FormatInfo.SortableDateTimePattern, FormatInfo))
+      Dim DcDate As DateTime = DirectCast(Properties(DcDateElement), DateTime)
+      If DcDate <> DateTime.MinValue Then xml.WriteElementString("dc", "date", "http://purl.org/dc/elements/1.1/", DcDate.ToString(FormatInfo.SortableDateTimePattern, FormatInfo))
       If Me.Source IsNot Nothing Then Me.Source.Save(xml)
 
       xml.WriteEndElement()
