@@ -163,14 +163,9 @@ Namespace Rdf
         Protected Const dcIdentifierElement As String = "dc:identifier"
         Protected Const dcSourceElement As String = "dc:source"
         Protected Const dcLanguageElement As String = "dc:language"
-        ''' <summary>
-        ''' dcReleationElement and dcRelationElement hold the same text. Only dcReleationElement is
-        ''' used as a key.
-        ''' </summary>
-        Protected Const dcReleationElement As String = "dc:relation"
+        Protected Const dcRelationElement As String = "dc:relation"
         Protected Const dcCoverageElement As String = "dc:coverage"
         Protected Const dcRightsElement As String = "dc:rights"
-        Protected Const dcRelationElement As String = "dc:relation"
 
         ''' <summary>
         ''' Every property reads its key with a direct cast, so each one is seeded here. dc:date
@@ -194,7 +189,7 @@ Namespace Rdf
             Properties.Add(dcIdentifierElement, String.Empty)
             Properties.Add(dcSourceElement, String.Empty)
             Properties.Add(dcLanguageElement, String.Empty)
-            Properties.Add(dcReleationElement, String.Empty)
+            Properties.Add(dcRelationElement, String.Empty)
             Properties.Add(dcCoverageElement, String.Empty)
             Properties.Add(dcRightsElement, String.Empty)
         End Sub
@@ -366,10 +361,10 @@ Namespace Rdf
         End Property
         Public Property dcRelation() As String
             Get
-                Return CType(Properties(dcReleationElement), String)
+                Return CType(Properties(dcRelationElement), String)
             End Get
             Set(ByVal Value As String)
-                Properties(dcReleationElement) = Value
+                Properties(dcRelationElement) = Value
             End Set
         End Property
         Public Property dcCoverage() As String
@@ -437,7 +432,7 @@ Namespace Rdf
                             dcSource = xml.ReadElementContentAsString()
                         Case dcLanguageElement
                             dcLanguage = xml.ReadElementContentAsString()
-                        Case dcReleationElement
+                        Case dcRelationElement
                             dcRelation = xml.ReadElementContentAsString()
                         Case dcCoverageElement
                             dcCoverage = xml.ReadElementContentAsString()

@@ -10,7 +10,7 @@ Namespace Rss
     Protected Const titleElement As String = "title"
     Protected Const linkElement As String = "link"
     Protected Const widthElement As String = "width"
-    Protected Const heigthElement As String = "height"
+    Protected Const heightElement As String = "height"
 
     Private urlValue, titleValue, linkValue As String
 
@@ -81,7 +81,7 @@ Namespace Rss
             Case widthElement
               ' ReadElementContentAsInt throws if width or height is not an integer.
               Width = xml.ReadElementContentAsInt()
-            Case heigthElement
+            Case heightElement
               Height = xml.ReadElementContentAsInt()
             Case Else
               xml.Skip()
@@ -102,7 +102,7 @@ Namespace Rss
       xml.WriteElementString(titleElement, Title)
       xml.WriteElementString(linkElement, Link)
       xml.WriteElementString(widthElement, Width.ToString())
-      xml.WriteElementString(heigthElement, Height.ToString())
+      xml.WriteElementString(heightElement, Height.ToString())
 
       xml.WriteEndElement()
     End Sub
