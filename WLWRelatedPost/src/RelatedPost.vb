@@ -26,7 +26,7 @@ Public Class RelatedPost
 #End Region
 
 #Region " Form Event Handlers "
-    Private Sub SelectTextTemplate_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub RelatedPost_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         My.Settings.MainDialogLocation = Me.Location
         My.Settings.MainDialogSize = Me.Size
         My.Settings.Save()
@@ -37,14 +37,14 @@ Public Class RelatedPost
 
     End Sub
 
-    Private Sub SelectTextTemplate_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
+    Private Sub RelatedPost_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
         Dim AboutDialog As New AboutBox()
         AboutDialog.ShowDialog(DirectCast(Me, System.Windows.Forms.IWin32Window))
         AboutDialog.Dispose()
         e.Cancel = True
     End Sub
 
-    Private Sub SelectTextTemplate_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub RelatedPost_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If My.Settings.MainDialogLocation.Height > -1 Then Me.Location = My.Settings.MainDialogLocation
         If My.Settings.MainDialogSize.Height > -1 Then Me.Size = My.Settings.MainDialogSize
         Cursor = Cursors.WaitCursor
