@@ -138,7 +138,7 @@ Public Class ManageSourceList
         If Not e.Data.GetDataPresent("System.Windows.Forms.TreeNode", True) Then Return
 
         Dim targetTree As TreeView = CType(sender, TreeView)
-        Dim targetPoint As Point = CType(sender, TreeView).PointToClient(New Point(e.X, e.Y))
+        Dim targetPoint As Point = targetTree.PointToClient(New Point(e.X, e.Y))
         Dim targetNode As TreeNode = targetTree.GetNodeAt(targetPoint)
         If targetTree.SelectedNode IsNot targetNode Then
             targetTree.SelectedNode = targetNode
@@ -217,7 +217,7 @@ Public Class ManageSourceList
         blog.FeedUrl = feedUrl
         blog.Title = theFeed.Title
         ' ContentURL is preferred. When it is empty, URL is used instead.
-        If CDbl(theFeed.ContentURL.Length.ToString) > 0 Then
+        If theFeed.ContentURL.Length > 0 Then
             blog.Url = theFeed.ContentURL
         Else
             blog.Url = theFeed.URL

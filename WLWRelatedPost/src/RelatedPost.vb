@@ -39,7 +39,7 @@ Public Class RelatedPost
 
     Private Sub RelatedPost_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
         Dim AboutDialog As New AboutBox()
-        AboutDialog.ShowDialog(DirectCast(Me, System.Windows.Forms.IWin32Window))
+        AboutDialog.ShowDialog(Me)
         AboutDialog.Dispose()
         e.Cancel = True
     End Sub
@@ -131,7 +131,7 @@ Public Class RelatedPost
 
     Private Sub AboutLinkLabel_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles AboutLinkLabel.LinkClicked
         Dim AboutDialog As New AboutBox()
-        AboutDialog.ShowDialog(DirectCast(Me, System.Windows.Forms.IWin32Window))
+        AboutDialog.ShowDialog(Me)
         AboutDialog.Dispose()
     End Sub
 
@@ -255,7 +255,7 @@ Public Class RelatedPost
         Dim BlogList As List(Of mb.BlogGroup) = My.FenneDor.Blogs.ReadOpml(_Settings.FeedOPML)
         Dim BlogGroup As mb.BlogGroup
         For Each BlogGroup In BlogList
-            FeedsComboBox.Items.AddRange(DirectCast(BlogGroup, List(Of mb.BlogInfo)).ToArray)
+            FeedsComboBox.Items.AddRange(BlogGroup.ToArray)
         Next
 
 

@@ -120,8 +120,8 @@ Namespace Rdf
             If Url <> String.Empty Then xml.WriteElementString(urlElement, Url)
             If Title <> String.Empty Then xml.WriteElementString(titleElement, Title)
             If Link <> String.Empty Then xml.WriteElementString(linkElement, Link)
-            If Width <> String.Empty Then xml.WriteElementString(widthElement, Width.ToString)
-            If Height <> String.Empty Then xml.WriteElementString(heightElement, Height.ToString)
+            If Width <> String.Empty Then xml.WriteElementString(widthElement, Width)
+            If Height <> String.Empty Then xml.WriteElementString(heightElement, Height)
 
             xml.WriteEndElement()
         End Sub

@@ -265,8 +265,7 @@ Namespace Rss
                 reader = XmlReader.Create(dataStream)
                 ' The format is checked before any channel data is read, so a feed that is not RSS
                 ' changes nothing on this instance.
-                Dim t As FeedFormat = GetFeedFormat(reader)
-                If t = FeedFormat.RSS Then
+                If GetFeedFormat(reader) = FeedFormat.RSS Then
                     Load(reader)
                 Else
                     Throw New Exception("Unrecognized feed format")
@@ -301,7 +300,6 @@ Namespace Rss
             ' Richiamato dopo che l'XmlReader è stato posizionato su un nodo 
             ' di tipo elemento
             Dim newCategory As Category
-            Dim newCloud As Cloud
             Dim entry As RssFeedEntry
 
             ' Each branch must move the reader off the current element. A branch that leaves the
@@ -358,8 +356,7 @@ Namespace Rss
                             Docs = xml.ReadElementContentAsString
 
                         Case "cloud"
-                            newCloud = New Cloud()
-                            Me.Cloud = newCloud
+                            Me.Cloud = New Cloud()
                             Me.Cloud.Load(xml)
 
                         Case ttlElement
